@@ -560,7 +560,7 @@ namespace SampleApp_iID_interface_prot.V4_VS2010
 
 
       // Iso 18000 6a/b/c +++++++++++++++++++++++++++++++++++++
-      internal int ISO18000_ReadWords(Byte [] epc, Byte[] data, UInt16 _bank, UInt16 _address, UInt16 _length)
+      public int ISO18000_ReadWords(Byte [] epc, Byte[] data, UInt16 _bank, UInt16 _address, UInt16 _length)
       {
           int i = 0;
           Port_Handle = c_get_port_state(Port_Handle);
@@ -622,7 +622,7 @@ namespace SampleApp_iID_interface_prot.V4_VS2010
       }
 
 
-      internal int ISO18000_ReadWords_Secure(Byte[] epc, Byte[] data, UInt16 _bank, UInt16 _address, UInt16 _length, Byte[] _password)
+      public int ISO18000_ReadWords_Secure(Byte[] epc, Byte[] data, UInt16 _bank, UInt16 _address, UInt16 _length, Byte[] _password)
       {
           int i = 0;
           Port_Handle = c_get_port_state(Port_Handle);
