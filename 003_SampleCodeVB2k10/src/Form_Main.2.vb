@@ -841,11 +841,11 @@ Partial Public Class Form_Main
                 i = 0
                 Strg = ""
 
-                'If 0x00 after position read_array[i+1] there is no
+                'If 0x00 at position read_array[i+1] there is no
                 '	further readable part out of the dos style text
 
                 While ((i < Reader.Length) AndAlso (Reader.Read_Array(i + 1) <> 0))
-                    Strg += Chr(Reader.Read_Array(i))
+                    Strg += Chr(Reader.Read_Array(i + 1))
                     i = i + 1
                 End While
 

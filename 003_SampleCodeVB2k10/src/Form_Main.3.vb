@@ -374,10 +374,10 @@ Partial Public Class Form_Main
 
                 counterspointer += 1
                 ' When counterspointer reaches the end of counters, the array is rebuilt larger;
-                ' for example, a length of 10 is copied into 11 slots and then into a new array of
-                ' 112.
+                ' for example, a length of 10 is copied into 10 slots and then into a new array of
+                ' 111.
                 If counterspointer > counters.Length - 1 Then
-                    Dim icounters As Integer() = New Integer(counters.Length) {}
+                    Dim icounters As Integer() = New Integer(counters.Length - 1) {}
                     Dim guidlist As New List(Of String)(counters.Length)
                     For j As Integer = 0 To counters.Length - 1
                         icounters(j) = counters(j)
@@ -461,7 +461,7 @@ Partial Public Class Form_Main
 
         End If
 
-        ergeb = Reader.ISO_WriteWords(uid_weiteres, hex_array_words, Convert.ToUInt16(numericUpDown_page.Value), Convert.ToUInt16(numericUpDown_address.Value), Convert.ToUInt16(numericUpDown_count.Value))
+        ergeb = Reader.ISO18000_WriteWords(uid_weiteres, hex_array_words, Convert.ToUInt16(numericUpDown_page.Value), Convert.ToUInt16(numericUpDown_address.Value), Convert.ToUInt16(numericUpDown_count.Value))
         ISO18000_6c_ResultOutput(ergeb, "")
     End Sub
 
@@ -482,7 +482,7 @@ Partial Public Class Form_Main
             End Try
         End If
 
-        ergeb = Reader.ISO_ReadWords(uid_weiteres, hex_array_words, Convert.ToUInt16(numericUpDown_page.Value), Convert.ToUInt16(numericUpDown_address.Value), Convert.ToUInt16(numericUpDown_count.Value))
+        ergeb = Reader.ISO18000_ReadWords(uid_weiteres, hex_array_words, Convert.ToUInt16(numericUpDown_page.Value), Convert.ToUInt16(numericUpDown_address.Value), Convert.ToUInt16(numericUpDown_count.Value))
 
 
         Strg = String.Empty
