@@ -7,7 +7,7 @@ runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 passed=0; failed=0
 for project in tests/*/; do
   name=$(basename "$project")
-  out=$(xvfb-run -a mono "$runner" "$project/bin/Debug/net48/$name.dll" -noshadow -parallel none 2>&1)
+  out=$(timeout 900 xvfb-run -a mono "$runner" "$project/bin/Debug/net48/$name.dll" -noshadow -parallel none 2>&1)
   echo "$out"
   summary=$(echo "$out" | grep -oE "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+" | tail -1)
   if [ -z "$summary" ]; then failed=$((failed + 1)); continue; fi

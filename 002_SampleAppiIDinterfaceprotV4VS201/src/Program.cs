@@ -1,5 +1,6 @@
 using System;
 using System.Windows.Forms;
+using SampleApp_iID_interface_prot.V4_VB2010;
 
 /* Hinzugefuegt fuer externen Dllaufruf */
 

@@ -57,7 +57,7 @@ Friend Module WindowDriver
                 For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
                     If open.Modal Then
                         shown &= MessageText(open) & ";"
-                        open.Close()
+                        open.DialogResult = DialogResult.OK
                     End If
                 Next
             End Sub

@@ -32,6 +32,19 @@ Partial Public Class Form_Main
 	Public Shared Function MessageBeep(ByVal type As MessageBeepType) As Boolean
 	End Function
 
+#Region """PInvoke...."
+
+	Public Enum MessageBeepType
+		DefaultBeep = -1
+		Ok = &H0
+		ErrorBeep = &H10
+		Question = &H20
+		Warning = &H30
+		Information = &H40
+	End Enum
+
+#End Region
+
 	''' <summary>
 	''' With Just My Code enabled, the debugger steps over this method.
 	''' </summary>
