@@ -152,6 +152,10 @@ Public Class V4WindowTests
         Click(window, "button_Cancel")
         Tick(window, "Timer_Scan")
         Assert.False(Ctl(Of Timer)(window, "Timer_Scan").Enabled)
+        ' the presence check runs again after the scan
+        Assert.True(Ctl(Of Timer)(window, "Timer_CheckReader").Enabled)
+        Tick(window, "Timer_CheckReader")
+        Assert.Equal("READER ID 4711, driver ver 16.80 present.", Status())
     End Sub
 
     <Fact>
@@ -229,7 +233,7 @@ Public Class V4WindowTests
     End Sub
 
     <Fact>
-    Public Sub AFI_is_set_read_back_and_filters_the_inventory()
+    Public Sub AFI_is_set_and_read_back()
         Start()
         ShowTab(window, "tabPage_IsoUHF")
         Assert.Equal("No AFI set;", CloseMessageBoxes(Sub() Click(window, "button_getAFI")))

@@ -668,6 +668,7 @@ Partial Public Class Form_Main
         If (cancelread = True) Then
             Me.progressBar.Value = 0
             Timer_Scan.Enabled = False
+            Timer_CheckReader.Enabled = True
         End If
 
         ergeb = Reader.Reader_Identify()
