@@ -664,7 +664,7 @@ Partial Public Class Form_Main
         Me.progressBar.Value += 1
         Me.Refresh()
 
-        ' Cancelling only disables the timer. This tick still goes on to the identify below.
+        ' Cancelling stops the scan and switches the presence check back on. This tick still goes on to the identify below.
         If (cancelread = True) Then
             Me.progressBar.Value = 0
             Timer_Scan.Enabled = False
