@@ -134,7 +134,7 @@ Partial Public Class Form_Main
             StatusBar_Main.Text = String.Format("Transferring {0} bytes...", numeric_Bytes.Value)
             StatusBar_Main.Refresh()
 
-            ergeb = Reader.Reader_ReadData(CByte(numeric_Block.Value), CByte(numeric_Addr.Value), CByte(numeric_Bytes.Value))
+            ergeb = Reader.Reader_ReadData(CByte(numeric_Block.Value), CInt(numeric_Addr.Value), CByte(numeric_Bytes.Value))
 
             If ergeb = 0 Then
                 MessageBeep(MessageBeepType.Ok)
@@ -201,7 +201,7 @@ Partial Public Class Form_Main
             StatusBar_Main.Text = String.Format("Transferring {0} bytes...", numeric_Bytes.Value)
             StatusBar_Main.Refresh()
 
-            ergeb = Reader.Reader_WriteData(CByte(numeric_Block.Value), CByte(numeric_Addr.Value), CByte(numeric_Bytes.Value))
+            ergeb = Reader.Reader_WriteData(CByte(numeric_Block.Value), CInt(numeric_Addr.Value), CByte(numeric_Bytes.Value))
 
             If ergeb = 0 Then
                 MessageBeep(MessageBeepType.Ok)

@@ -180,10 +180,10 @@ Public Class V4WindowTests
 
     <Fact>
     Public Sub Hex_tab_writes_and_reads_a_block_and_refuses_more_than_128_bytes()
-        Start(OneTag)
+        Start("868 1 3000E2000011223344556677 512" & vbLf)
         ShowTab(window, "tabPage_ReadWrite")
         Ctl(Of NumericUpDown)(window, "numeric_Block").Value = 3
-        Ctl(Of NumericUpDown)(window, "numeric_Addr").Value = 2
+        Ctl(Of NumericUpDown)(window, "numeric_Addr").Value = 300
         Ctl(Of NumericUpDown)(window, "numeric_Bytes").Value = 4
         SetText("Edit_RW", "DE AD BE EF")
         Click(window, "button_Write")

@@ -163,10 +163,10 @@ Public Class SampleCodeWindowTests
 
     <Fact>
     Public Sub Hex_tab_writes_and_reads_a_block()
-        Start(OneTag)
+        Start("868 1 3000E2000011223344556677 512" & vbLf)
         ShowTab(window, "tabPage_ReadWrite")
         Ctl(Of NumericUpDown)(window, "numeric_Block").Value = 3
-        Ctl(Of NumericUpDown)(window, "numeric_Addr").Value = 2
+        Ctl(Of NumericUpDown)(window, "numeric_Addr").Value = 300
         Ctl(Of NumericUpDown)(window, "numeric_Bytes").Value = 4
         Dim data As TextBox = Ctl(Of TextBox)(window, "Edit_RW")
         data.Text = "DE AD BE EF"

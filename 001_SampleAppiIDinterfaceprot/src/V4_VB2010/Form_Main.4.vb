@@ -951,7 +951,7 @@ Partial Public Class Form_Main
             StatusBar_Main.Text = String.Format("Transferring {0} bytes...", Me.numeric_Bytes.Value)
             StatusBar_Main.Refresh()
 
-            ergeb = Reader.Reader_ReadData(CByte(Me.numeric_Block.Value), CByte(Me.numeric_Addr.Value), CByte(Me.numeric_Bytes.Value))
+            ergeb = Reader.Reader_ReadData(CByte(Me.numeric_Block.Value), CInt(Me.numeric_Addr.Value), CByte(Me.numeric_Bytes.Value))
 
             If ergeb = 0 Then
                 MessageBeep(MessageBeepType.Ok)
@@ -1009,7 +1009,7 @@ Partial Public Class Form_Main
             StatusBar_Main.Text = String.Format("Transferring {0} bytes...", Me.numeric_Bytes.Value)
             StatusBar_Main.Refresh()
 
-            ergeb = Reader.Reader_WriteData(CByte(Me.numeric_Block.Value), CByte(Me.numeric_Addr.Value), CByte(Me.numeric_Bytes.Value))
+            ergeb = Reader.Reader_WriteData(CByte(Me.numeric_Block.Value), CInt(Me.numeric_Addr.Value), CByte(Me.numeric_Bytes.Value))
 
             If ergeb = 0 Then
                 MessageBeep(MessageBeepType.Ok)
