@@ -58,6 +58,10 @@ Partial Public Class Form_Main
         Timer_Scan.Enabled = False
         Timer_CheckReader.Enabled = False
         Timer_ReadText.Enabled = False
+        Timer_WriteText.Enabled = False
+        Timer_Read.Enabled = False
+        Timer_Write.Enabled = False
+        Timer_ScanUIIs.Enabled = False
 
         Reader.Reader_CloseInterface()
         Call MessageBeep(MessageBeepType.Ok)

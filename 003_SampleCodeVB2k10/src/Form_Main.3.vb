@@ -77,15 +77,16 @@ Partial Public Class Form_Main
         Dim Words() As String = Edit_RW.Text.Split(CChar(" "), CChar("-"))
         Dim f As Integer = 0
         For Each w As String In Words
-            If w.Equals(" ") Then
+            If w.Equals("") Then
 
             Else
                 ' Each word must be a hex byte; the first one that fails to parse stops the write
-                ' without any message.
+                ' with a message.
                 Try
                     Reader.Write_Array(f) = Convert.ToByte(w, 16)
                 Catch ex As Exception
                     Timer_Write.Enabled = False
+                    MessageBox.Show("Error converting hex data. Please check!", "Information")
                     Exit Sub
                 End Try
 
@@ -187,7 +188,7 @@ Partial Public Class Form_Main
 
 
         If ergeb = 0 Then
-            panel_ReadWrite.BackColor = Color.LightGreen
+            panel_RW.BackColor = Color.LightGreen
             Refresh()
 
             Reader.From = 0
@@ -262,8 +263,13 @@ Partial Public Class Form_Main
 #Region """ ISO18000-6c """
 
     Private Sub button_setAFI_Click(ByVal sender As Object, ByVal e As EventArgs) Handles button_setAFI.Click
-        ' textBox_AFI must hold a single hex byte (00 to FF), or Convert.ToByte throws.
-        Reader.Reader_SetAFI(Convert.ToByte(textBox_AFI.Text, 16))
+        ' textBox_AFI must hold a single hex byte (00 to FF); other text is refused with a message.
+        Try
+            Reader.Reader_SetAFI(Convert.ToByte(textBox_AFI.Text, 16))
+        Catch ex As Exception
+            MessageBox.Show("Error converting hex data. Please check!")
+            Exit Sub
+        End Try
         ' The AFI filter checkbox is enabled only after an AFI has been set, and it is disabled
         ' again when reading the AFI fails.
         If checkBox_FilterAFI.Enabled = False Then
@@ -365,9 +371,8 @@ Partial Public Class Form_Main
                     counters(counters.Length - 2) = 0
                     counters(counterspointer - 1) = COSave
                     MessageBeep(MessageBeepType.Ok)
-                    ' Only the first repeated tag in a round is handled; the rest of _array is not
-                    ' looked at until the next tick.
-                    Exit Sub
+                    ' The rest of _array is handled in the same round.
+                    Continue For
                 End If
                 listBox_UIIs.Items.Add(UID_String)
                 uidlist.Add(UID_String)

@@ -192,6 +192,13 @@ Public Class V4WindowTests
         Assert.Equal("", Text("Edit_RW"))
         Tick(window, "Timer_Read", 2)
         Assert.Equal("DE-AD-BE-EF", Text("Edit_RW"))
+        ' A trailing separator leaves an empty word, which is skipped.
+        SetText("Edit_RW", "CA FE ")
+        Assert.Null(CloseMessageBoxes(Sub() Click(window, "button_Write")))
+        Tick(window, "Timer_Write", 2)
+        Click(window, "button_Read")
+        Tick(window, "Timer_Read", 2)
+        Assert.Equal("CA-FE-00-00", Text("Edit_RW"))
         Click(window, "button1")
         Assert.Equal("", Text("Edit_RW"))
 
@@ -207,12 +214,12 @@ Public Class V4WindowTests
         ShowTab(window, "tabPage_IsoUHF")
         Click(window, "button_ReadUIIs")
         Tick(window, "Timer_ScanUIIs", 2)
-        Assert.Equal({"AB12", HexEntry & " (1) "}, Items())
+        Assert.Equal({HexEntry & " (1) ", "AB12 (1) "}, Items())
         Click(window, "button_CancelUIIs")
         Tick(window, "Timer_ScanUIIs")
         Assert.False(Ctl(Of Timer)(window, "Timer_ScanUIIs").Enabled)
 
-        Ctl(Of ListBox)(window, "listBox_UIIs").SelectedIndex = 1
+        Ctl(Of ListBox)(window, "listBox_UIIs").SelectedIndex = 0
         Assert.Equal("E2000011223344556677", Ctl(Of Label)(window, "label_selectedEPC").Text)
         Assert.Equal("E2000011223344556677", Ctl(Of Label)(window, "label_selectedEPC2").Text)
     End Sub
@@ -223,12 +230,12 @@ Public Class V4WindowTests
         ShowTab(window, "tabPage_IsoUHF")
         Click(window, "button_ReadUIIsRSSIs")
         Tick(window, "Timer_ScanUIIs_RSSIs", 2)
-        Assert.Equal({"AB12 //// -50.0", HexEntry & " //// -42.5 (1) "}, Items())
+        Assert.Equal({HexEntry & " //// -42.5 (1) ", "AB12 //// -50.0 (1) "}, Items())
         Click(window, "button_CancelUIIs")
         Tick(window, "Timer_ScanUIIs_RSSIs")
         Assert.False(Ctl(Of Timer)(window, "Timer_ScanUIIs_RSSIs").Enabled)
 
-        Ctl(Of ListBox)(window, "listBox_UIIs").SelectedIndex = 1
+        Ctl(Of ListBox)(window, "listBox_UIIs").SelectedIndex = 0
         Assert.Equal("E2000011223344556677", Ctl(Of Label)(window, "label_selectedEPC").Text)
     End Sub
 
@@ -237,6 +244,7 @@ Public Class V4WindowTests
         Start()
         ShowTab(window, "tabPage_IsoUHF")
         Assert.Equal("No AFI set;", CloseMessageBoxes(Sub() Click(window, "button_getAFI")))
+        Assert.Equal("Error converting hex data. Please check!;", CloseMessageBoxes(Sub() Click(window, "button_setAFI")))
         SetText("textBox_AFI", "A2")
         Click(window, "button_setAFI")
         SetText("textBox_AFI", "")

@@ -178,6 +178,14 @@ Public Class SampleCodeWindowTests
         Tick(window, "Timer_Read", 2)
         Assert.Equal("DE-AD-BE-EF", data.Text)
 
+        ' A trailing separator leaves an empty word, which is skipped.
+        data.Text = "CA FE "
+        Assert.Null(CloseMessageBoxes(Sub() Click(window, "button_Write")))
+        Tick(window, "Timer_Write", 2)
+        Click(window, "button_Read")
+        Tick(window, "Timer_Read", 2)
+        Assert.Equal("CA-FE-00-00", data.Text)
+
         Click(window, "button1")
         Assert.Equal("", data.Text)
     End Sub
@@ -200,13 +208,13 @@ Public Class SampleCodeWindowTests
         Tick(window, "Timer_ScanUIIs")
         Assert.Equal({HexEntry, "AB12"}, Items("listBox_UIIs"))
         Tick(window, "Timer_ScanUIIs")
-        Assert.Equal({"AB12", HexEntry & " (1) "}, Items("listBox_UIIs"))
+        Assert.Equal({HexEntry & " (1) ", "AB12 (1) "}, Items("listBox_UIIs"))
 
         Click(window, "button_CancelUIIs")
         Tick(window, "Timer_ScanUIIs")
         Assert.False(Ctl(Of Timer)(window, "Timer_ScanUIIs").Enabled)
 
-        Ctl(Of ListBox)(window, "listBox_UIIs").SelectedIndex = 1
+        Ctl(Of ListBox)(window, "listBox_UIIs").SelectedIndex = 0
         Assert.Equal("E2000011223344556677", Ctl(Of Label)(window, "label_selectedEPC").Text)
     End Sub
 
@@ -224,6 +232,7 @@ Public Class SampleCodeWindowTests
         Start()
         ShowTab(window, "tabPage_IsoUHF")
         Assert.Equal("No AFI set;", CloseMessageBoxes(Sub() Click(window, "button_getAFI")))
+        Assert.Equal("Error converting hex data. Please check!;", CloseMessageBoxes(Sub() Click(window, "button_setAFI")))
 
         Ctl(Of TextBox)(window, "textBox_AFI").Text = "A2"
         Click(window, "button_setAFI")

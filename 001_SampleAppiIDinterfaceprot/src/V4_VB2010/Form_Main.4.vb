@@ -99,6 +99,7 @@ Partial Public Class Form_Main
         Timer_ScanUIIs.Enabled = False
         Timer_Write.Enabled = False
         Timer_WriteText.Enabled = False
+        Timer_ScanUIIs_RSSIs.Enabled = False
         'close communication port
         Reader.Reader_CloseInterface()
         ' The beep plays after the port has been closed.
@@ -903,15 +904,16 @@ Partial Public Class Form_Main
             Reader.Write_Array(CntIdx) = 0
         Next
 
-        ' one hex byte per word ("AA BB" or "AA-BB"); a bad word stops without message
+        ' one hex byte per word ("AA BB" or "AA-BB"); a bad word stops with a message
         Dim Words() As String = Me.Edit_RW.Text.Split(CChar(" "), CChar("-"))
         Dim f As Integer = 0
         For Each w As String In Words
-            If Not w.Equals(" ") Then
+            If Not w.Equals("") Then
                 Try
                     Reader.Write_Array(f) = Convert.ToByte(w, 16)
                 Catch ex As Exception
                     Timer_Write.Enabled = False
+                    MessageBox.Show("Error converting hex data. Please check!", "Information")
                     Exit Sub
                 End Try
                 f += 1
@@ -997,7 +999,7 @@ Partial Public Class Form_Main
         ergeb = Reader.Reader_Identify()
 
         If ergeb = 0 Then
-            Me.panel_ReadWrite.BackColor = Color.LightGreen
+            Me.panel_RW.BackColor = Color.LightGreen
             Me.Refresh()
 
             Reader.From = 0
@@ -1032,8 +1034,13 @@ Partial Public Class Form_Main
 #Region "ISO18000-6c - AFI"
 
     Private Sub button_setAFI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles button_setAFI.Click
-        ' textBox_AFI holds one hex byte
-        Reader.Reader_SetAFI(Convert.ToByte(Me.textBox_AFI.Text, 16))
+        ' textBox_AFI holds one hex byte; other text is refused with a message
+        Try
+            Reader.Reader_SetAFI(Convert.ToByte(Me.textBox_AFI.Text, 16))
+        Catch ex As Exception
+            MessageBox.Show("Error converting hex data. Please check!")
+            Exit Sub
+        End Try
         ' the AFI filter can be used once an AFI is set
         If Me.checkBox_FilterAFI.Enabled = False Then
             Me.checkBox_FilterAFI.Enabled = True
@@ -1153,8 +1160,8 @@ Partial Public Class Form_Main
                     counters(counters.Length - 2) = 0
                     counters(counterspointer - 1) = COSave
                     MessageBeep(MessageBeepType.Ok)
-                    ' only the first repeated tag of a round is handled
-                    Exit Sub
+                    ' the rest of the round is handled too
+                    Continue For
                 End If
 
                 ' new tag
