@@ -209,8 +209,8 @@ Partial Public Class Form_Main
         End If
 
 
-        ' 80 is 0x50, so this warns for any sub version below the 0x10.0x50 named in the message.
-        If (Reader.Version_Sub_Driver_Engine < 80) Then
+        ' 80 is 0x50, so this warns for any version below the 0x10.0x50 named in the message.
+        If (Reader.Version_Main_Driver_Engine < &H10) OrElse (Reader.Version_Main_Driver_Engine = &H10 AndAlso Reader.Version_Sub_Driver_Engine < 80) Then
             MessageBox.Show("Driver version 0x10.0x50 recommended in order to perform extended ISO18000-6 functionality")
 
         End If

@@ -279,9 +279,7 @@ Partial Public Class Form_Main
         End If
 
         ' warn if current version is < 1.80
-        If (Reader.Version_Sub_Driver_Engine < 80) Then
-            ' Only the sub version is compared. Any driver whose sub version is below 80 triggers
-            ' this message, whatever its main version; for example, main 2 with sub 10 also warns.
+        If (Reader.Version_Main_Driver_Engine < &H10) OrElse (Reader.Version_Main_Driver_Engine = &H10 AndAlso Reader.Version_Sub_Driver_Engine < 80) Then
             MessageBox.Show("Driver version 0x10.0x50 recommended in order to perform extended ISO18000-6 functionality")
         End If
 

@@ -413,6 +413,7 @@ namespace SampleApp_iID_interface_prot.V4_VS2010
 
                           _uiis[i] = System.Text.Encoding.UTF8.GetString(temp, 0, temp.Length);
                       }
+                      else break;  // a UII that fails to decode ends the round with its status
                   }
                   else
                   {
@@ -464,6 +465,7 @@ namespace SampleApp_iID_interface_prot.V4_VS2010
                           // 12.3".
                           _uiis[i] = System.Text.Encoding.UTF8.GetString(temp, 0, temp.Length) + String.Format(" //// {0:0.0}", rssi_values[i]);
                       }
+                      else break;  // a UII that fails to decode ends the round with its status
                   }
                   else
                   {
