@@ -132,16 +132,15 @@ Partial Public Class Form_Main
         menuItem_CF.Checked = False
         menuItem_BLUESPP.Checked = False
         menuItem_USB.Checked = False
-        ' The numbers are the PortTypeEnum values named in the comments. A port type with any
-        ' other value leaves all four items unchecked.
+        ' A port type with any other value leaves all four items unchecked.
         Select Case Reader.PortType
-            Case 0 ' Serial
+            Case PortTypeEnum.Serial_Port
                 menuItem_Serial.Checked = True
-            Case 1 ' CF_Card
+            Case PortTypeEnum.CF_Port
                 menuItem_CF.Checked = True
-            Case 2 ' Bluetooth
+            Case PortTypeEnum.BLUESPP_Port
                 menuItem_BLUESPP.Checked = True
-            Case 4 ' USB
+            Case PortTypeEnum.USB_Port
                 menuItem_USB.Checked = True
         End Select
 

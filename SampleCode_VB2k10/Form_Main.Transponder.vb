@@ -20,11 +20,11 @@ Partial Public Class Form_Main
 
     Private Sub checkBox_LegicFS_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles checkBox_LegicFS.CheckedChanged
         If checkBox_LegicFS.Checked = True Then
-            ' Only bit &H40000000 of the mask is toggled here; Driver_SetParameters sends the
+            ' Only the LEGIC FS bit of the mask is toggled here; Driver_SetParameters sends the
             ' changed mask to the driver.
-            Reader.DriverSystemMask = Reader.DriverSystemMask Or &H40000000
+            Reader.DriverSystemMask = Reader.DriverSystemMask Or DRVSysMask.LEGIC_FS_En
         Else
-            Reader.DriverSystemMask = Reader.DriverSystemMask And Not &H40000000
+            Reader.DriverSystemMask = Reader.DriverSystemMask And Not DRVSysMask.LEGIC_FS_En
         End If
         Reader.Driver_SetParameters()
     End Sub

@@ -142,7 +142,7 @@ Partial Public Class Form_Main
         ' no tag is found. using 500 ms with multiple tags is okay.
         Reader.DriverTimeOut = 250
         ' enable the driver's system mask bits 0 to 9 and 11 (0x0DFF)
-        Reader.DriverSystemMask = 3583
+        Reader.DriverSystemMask = RFIDClass.DriverRFIDSystems.DEFAULT
 
         ' 1.2 Update reader parameters
         Reader.Driver_SetParameters()

@@ -141,7 +141,7 @@ Partial Public Class Form_Main
             Me.Refresh()
 
             Reader.From = 0
-            If (Reader.InterfaceType <> 868) Then
+            If (Reader.InterfaceType <> InterfaceTypes.Interface_868MHz) Then
                 ' text box limit, capped at the tag's capacity
                 Reader.Length = Me.Edit_TextDemo.MaxLength
                 If (Reader.Length > Reader.TagMaxLength) Then
@@ -199,7 +199,7 @@ Partial Public Class Form_Main
             Me.Refresh()
 
             Reader.From = 0
-            If (Reader.InterfaceType <> 868) Then
+            If (Reader.InterfaceType <> InterfaceTypes.Interface_868MHz) Then
                 Reader.Length = Me.Edit_TextDemo.MaxLength
                 If (Reader.Length > Reader.TagMaxLength) Then
                     Reader.Length = Reader.TagMaxLength
