@@ -188,16 +188,14 @@ Partial Public Class Form_Main
         checkBox_ISO14443B_Enable.Checked = CBool(Reader.DriverSystemMask And DRVSysMask.ISO14443B_En)
         checkBox_LegicFS.Checked = CBool(Reader.DriverSystemMask And DRVSysMask.LEGIC_FS_En)
 
-        numericUpDown_Timeout.Value = CInt(Reader.DriverTimeOut)
+        numericUpDown_Timeout.Value = Reader.DriverTimeOut
 
         If (Reader.Reader_Connected = 1) Then
 
-            Strg = String.Format("READER ID {0}, driver ver {1}.{2} initialized.", _
+            StatusBar_Main.Text = String.Format("READER ID {0}, driver ver {1}.{2} initialized.", _
                                  Reader.Reader_Id, _
                                  Reader.Version_Main_Driver_Engine, _
                                  Reader.Version_Sub_Driver_Engine)
-
-            StatusBar_Main.Text = Strg
             Call MessageBeep(MessageBeepType.Ok)
 
         Else
@@ -244,12 +242,10 @@ Partial Public Class Form_Main
 
             If (Reader.Reader_Connected = 1) Then
 
-                Strg = String.Format("READER ID {0}, driver ver {1}.{2} initialized.", _
+                StatusBar_Main.Text = String.Format("READER ID {0}, driver ver {1}.{2} initialized.", _
                                      Reader.Reader_Id, _
                                      Reader.Version_Main_Driver_Engine, _
                                      Reader.Version_Sub_Driver_Engine)
-
-                StatusBar_Main.Text = Strg
                 Call MessageBeep(MessageBeepType.Ok)
 
             Else

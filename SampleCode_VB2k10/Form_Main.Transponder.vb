@@ -73,8 +73,7 @@ Partial Public Class Form_Main
         Next
 
 
-        Dim hexarray As String() = New String(Convert.ToInt32(numeric_Bytes.Value)) {}
-        Dim Words() As String = Edit_RW.Text.Split(CChar(" "), CChar("-"))
+        Dim Words() As String = Edit_RW.Text.Split(" "c, "-"c)
         Dim f As Integer = 0
         For Each w As String In Words
             If w.Equals("") Then
@@ -143,7 +142,6 @@ Partial Public Class Form_Main
                 ' is done only once.
                 cancelread = True
                 i = 0
-                Strg = ""
                 Dim res As Byte() = New Byte(CInt(numeric_Bytes.Value) - 1) {}
                 While i < CInt(numeric_Bytes.Value)
                     ' The read data is copied from Read_Array starting at index 1, not 0.
@@ -166,7 +164,6 @@ Partial Public Class Form_Main
         Else
             panel_RW.BackColor = Color.Red
         End If
-        Exit Sub
     End Sub
 
 
@@ -232,7 +229,7 @@ Partial Public Class Form_Main
         ' The selected entry is read from uidlist, not from the list box text, so the count suffix
         ' never reaches the EPC label.
         If sel >= 0 And sel < listBox_UIIs.Items.Count And uidlist.Count > 0 Then
-            Dim selstring As String = Convert.ToString(uidlist(sel))
+            Dim selstring As String = uidlist(sel)
             ' This keeps only the text between "<" and ">" and removes spaces and dashes, leaving
             ' a plain hex string for HEXString.ToByteArray.
             If selstring.IndexOf("<") <> -1 Then
@@ -344,7 +341,7 @@ Partial Public Class Form_Main
 
         ' The upper bound is 10, so the buffer passed to the identify call holds 11 entries.
         Dim _array As String() = New String(10) {}
-        ergeb = CInt(Reader.Reader_Iso18000_Identify(_array))
+        ergeb = Reader.Reader_Iso18000_Identify(_array)
 
         If ergeb = 0 Then
             Dim UID_String As String
@@ -402,7 +399,6 @@ Partial Public Class Form_Main
                 'Select
                 listBox_UIIs.SelectedIndex = listBox_UIIs.Items.Count - 1
                 MessageBeep(MessageBeepType.Ok)
-                Continue For
             Next
         End If
 
@@ -437,7 +433,6 @@ Partial Public Class Form_Main
 
     Private Sub button_iso18000_write_Click(ByVal sender As Object, ByVal e As EventArgs) Handles button_iso18000_write.Click
         Dim hex_array_words As Byte() = Nothing
-        Dim ergeb As Integer
 
 
         Try
@@ -471,7 +466,6 @@ Partial Public Class Form_Main
     End Sub
 
     Private Sub button__iso18000_read_Click(ByVal sender As Object, ByVal e As EventArgs) Handles button__iso18000_read.Click
-        Dim ergeb As Integer
 
 
         ' The buffer has an upper bound of count + 1, so it holds count + 2 bytes.

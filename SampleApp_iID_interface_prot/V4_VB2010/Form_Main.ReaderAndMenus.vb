@@ -268,10 +268,7 @@ Partial Public Class Form_Main
         ' Is there a reader connected?
         If Reader.Reader_Connected = 1 Then
             ' Reader connected, will trigger reader detect timer
-            Strg = String.Format("READER ID {0}, driver ver {1}.{2} initialized.", Reader.Reader_Id, Reader.Version_Main_Driver_Engine, Reader.Version_Sub_Driver_Engine)
-            ' Strg is a form-level field, so it keeps the last status text until it is next
-            ' assigned.
-            StatusBar_Main.Text = Strg
+            StatusBar_Main.Text = String.Format("READER ID {0}, driver ver {1}.{2} initialized.", Reader.Reader_Id, Reader.Version_Main_Driver_Engine, Reader.Version_Sub_Driver_Engine)
             MessageBeep(MessageBeepType.Ok)
         Else
             ' The driver version is shown even when no reader answers.
@@ -326,8 +323,7 @@ Partial Public Class Form_Main
             ' Is there a reader connected?
             If Reader.Reader_Connected = 1 Then
                 ' Reader connected, will trigger reader detect timer
-                Strg = String.Format("READER ID {0}, driver ver {1}.{2} initialized.", Reader.Reader_Id, Reader.Version_Main_Driver_Engine, Reader.Version_Sub_Driver_Engine)
-                StatusBar_Main.Text = Strg
+                StatusBar_Main.Text = String.Format("READER ID {0}, driver ver {1}.{2} initialized.", Reader.Reader_Id, Reader.Version_Main_Driver_Engine, Reader.Version_Sub_Driver_Engine)
                 MessageBeep(MessageBeepType.Ok)
             Else
                 ' No reader connected, maybe timeout reached

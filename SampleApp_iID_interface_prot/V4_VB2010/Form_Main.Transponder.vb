@@ -256,7 +256,7 @@ Partial Public Class Form_Main
         Next
 
         ' one hex byte per word ("AA BB" or "AA-BB"); a bad word stops with a message
-        Dim Words() As String = Me.Edit_RW.Text.Split(CChar(" "), CChar("-"))
+        Dim Words() As String = Me.Edit_RW.Text.Split(" "c, "-"c)
         Dim f As Integer = 0
         For Each w As String In Words
             If Not w.Equals("") Then
@@ -312,7 +312,6 @@ Partial Public Class Form_Main
                 cancelread = True
                 ' the data starts at Read_Array(1)
                 i = 0
-                Strg = ""
                 Dim res As Byte() = New Byte(CInt(Me.numeric_Bytes.Value) - 1) {}
                 While i < CInt(Me.numeric_Bytes.Value)
                     res(i) = Reader.Read_Array(i + 1)
@@ -548,7 +547,7 @@ Partial Public Class Form_Main
         Dim sel As Integer = Me.listBox_UIIs.SelectedIndex
         ' the EPC comes from uidlist, so the count (and RSSI) suffix never reaches the labels
         If sel >= 0 And sel < Me.listBox_UIIs.Items.Count And uidlist.Count > 0 Then
-            Dim selstring As String = Convert.ToString(uidlist(sel))
+            Dim selstring As String = uidlist(sel)
             ' keep the text between "<" and ">" without spaces and dashes: plain hex
             If selstring.IndexOf("<") <> -1 Then
                 selstring = selstring.Remove(0, selstring.IndexOf("<") + 1)

@@ -405,13 +405,7 @@ namespace SampleApp_iID_interface_prot.V4_VS2010
                       Result = c_uii_decode(0, 1, tag_data, tag_offset + 2, tag_lengths[i] - 2, _uii, ref _uii_len);
                       if (Result == 0)
                       {
-                          Byte []temp = new Byte[_uii_len];
-                          for (int j=0; j<temp.Length; ++j)
-                          {
-                              temp[j] = _uii[j];
-                          }
-
-                          _uiis[i] = System.Text.Encoding.UTF8.GetString(temp, 0, temp.Length);
+                          _uiis[i] = System.Text.Encoding.UTF8.GetString(_uii, 0, _uii_len);
                       }
                       else break;  // a UII that fails to decode ends the round with its status
                   }
@@ -455,15 +449,9 @@ namespace SampleApp_iID_interface_prot.V4_VS2010
                       Result = c_uii_decode(0, 1, tag_data, tag_offset + 2, tag_lengths[i] - 2, _uii, ref _uii_len);
                       if (Result == 0)
                       {
-                          Byte[] temp = new Byte[_uii_len];
-                          for (int j = 0; j < temp.Length; ++j)
-                          {
-                              temp[j] = _uii[j];
-                          }
-
                           // The RSSI is appended with one decimal, e.g. 12.34 becomes " ////
                           // 12.3".
-                          _uiis[i] = System.Text.Encoding.UTF8.GetString(temp, 0, temp.Length) + String.Format(" //// {0:0.0}", rssi_values[i]);
+                          _uiis[i] = System.Text.Encoding.UTF8.GetString(_uii, 0, _uii_len) + String.Format(" //// {0:0.0}", rssi_values[i]);
                       }
                       else break;  // a UII that fails to decode ends the round with its status
                   }
@@ -534,8 +522,7 @@ namespace SampleApp_iID_interface_prot.V4_VS2010
       public Byte Reader_GetAFI(ref Byte _afi)
       {
           // Returns the driver status; the AFI value is passed back through _afi.
-          Byte retX = c_get_AFI_mask(ref _afi);
-          return retX;
+          return c_get_AFI_mask(ref _afi);
       }
       public Byte [] UII_encode(string _string)
       {
