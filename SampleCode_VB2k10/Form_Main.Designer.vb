@@ -25,7 +25,7 @@ Partial Class Form_Main
         Me.Edit_RW = New System.Windows.Forms.TextBox()
         Me.panel_TopRW = New System.Windows.Forms.Panel()
         Me.label1 = New System.Windows.Forms.Label()
-        Me.button1 = New System.Windows.Forms.Button()
+        Me.button_CancelRW = New System.Windows.Forms.Button()
         Me.numeric_Block = New System.Windows.Forms.NumericUpDown()
         Me.panel_RW = New System.Windows.Forms.Panel()
         Me.label2 = New System.Windows.Forms.Label()
@@ -48,7 +48,7 @@ Partial Class Form_Main
         Me.tabPage_18000RW = New System.Windows.Forms.TabPage()
         Me.panel_Cmd = New System.Windows.Forms.Panel()
         Me.button_iso18000_write = New System.Windows.Forms.Button()
-        Me.button__iso18000_read = New System.Windows.Forms.Button()
+        Me.button_iso18000_read = New System.Windows.Forms.Button()
         Me.label_selectedEPC = New System.Windows.Forms.Label()
         Me.Button_iso18000_6_c_read_epc_gen2 = New System.Windows.Forms.Button()
         Me.panel_Data = New System.Windows.Forms.Panel()
@@ -84,7 +84,7 @@ Partial Class Form_Main
         Me.menuItem_About = New System.Windows.Forms.MenuItem()
         Me.menuItem_Quit = New System.Windows.Forms.MenuItem()
         Me.menuItem2 = New System.Windows.Forms.MenuItem()
-        Me.menuItem_BTSPP = New System.Windows.Forms.MenuItem()
+        Me.menuItem_PortType = New System.Windows.Forms.MenuItem()
         Me.menuItem_Serial = New System.Windows.Forms.MenuItem()
         Me.menuItem_BLUESPP = New System.Windows.Forms.MenuItem()
         Me.menuItem_CF = New System.Windows.Forms.MenuItem()
@@ -307,7 +307,7 @@ Partial Class Form_Main
         'panel_TopRW
         '
         Me.panel_TopRW.Controls.Add(Me.label1)
-        Me.panel_TopRW.Controls.Add(Me.button1)
+        Me.panel_TopRW.Controls.Add(Me.button_CancelRW)
         Me.panel_TopRW.Controls.Add(Me.numeric_Block)
         Me.panel_TopRW.Controls.Add(Me.panel_RW)
         Me.panel_TopRW.Controls.Add(Me.label2)
@@ -330,14 +330,14 @@ Partial Class Form_Main
         Me.label1.TabIndex = 18
         Me.label1.Text = "Mem Block: "
         '
-        'button1
+        'button_CancelRW
         '
-        Me.button1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
-        Me.button1.Location = New System.Drawing.Point(202, 37)
-        Me.button1.Name = "button1"
-        Me.button1.Size = New System.Drawing.Size(84, 27)
-        Me.button1.TabIndex = 14
-        Me.button1.Text = "Cancel"
+        Me.button_CancelRW.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        Me.button_CancelRW.Location = New System.Drawing.Point(202, 37)
+        Me.button_CancelRW.Name = "button_CancelRW"
+        Me.button_CancelRW.Size = New System.Drawing.Size(84, 27)
+        Me.button_CancelRW.TabIndex = 14
+        Me.button_CancelRW.Text = "Cancel"
         '
         'numeric_Block
         '
@@ -534,7 +534,7 @@ Partial Class Form_Main
         'panel_Cmd
         '
         Me.panel_Cmd.Controls.Add(Me.button_iso18000_write)
-        Me.panel_Cmd.Controls.Add(Me.button__iso18000_read)
+        Me.panel_Cmd.Controls.Add(Me.button_iso18000_read)
         Me.panel_Cmd.Controls.Add(Me.label_selectedEPC)
         Me.panel_Cmd.Controls.Add(Me.Button_iso18000_6_c_read_epc_gen2)
         Me.panel_Cmd.Dock = System.Windows.Forms.DockStyle.Fill
@@ -552,14 +552,14 @@ Partial Class Form_Main
         Me.button_iso18000_write.Text = "iso18000_6_c_write_words"
         Me.button_iso18000_write.UseVisualStyleBackColor = True
         '
-        'button__iso18000_read
+        'button_iso18000_read
         '
-        Me.button__iso18000_read.Location = New System.Drawing.Point(16, 111)
-        Me.button__iso18000_read.Name = "button__iso18000_read"
-        Me.button__iso18000_read.Size = New System.Drawing.Size(201, 23)
-        Me.button__iso18000_read.TabIndex = 2
-        Me.button__iso18000_read.Text = "iso18000_6_c_read_words"
-        Me.button__iso18000_read.UseVisualStyleBackColor = True
+        Me.button_iso18000_read.Location = New System.Drawing.Point(16, 111)
+        Me.button_iso18000_read.Name = "button_iso18000_read"
+        Me.button_iso18000_read.Size = New System.Drawing.Size(201, 23)
+        Me.button_iso18000_read.TabIndex = 2
+        Me.button_iso18000_read.Text = "iso18000_6_c_read_words"
+        Me.button_iso18000_read.UseVisualStyleBackColor = True
         '
         'label_selectedEPC
         '
@@ -878,14 +878,14 @@ Partial Class Form_Main
         'menuItem2
         '
         Me.menuItem2.Index = 1
-        Me.menuItem2.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.menuItem_BTSPP, Me.menuItem4, Me.menuItem5})
+        Me.menuItem2.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.menuItem_PortType, Me.menuItem4, Me.menuItem5})
         Me.menuItem2.Text = "Options"
         '
-        'menuItem_BTSPP
+        'menuItem_PortType
         '
-        Me.menuItem_BTSPP.Index = 0
-        Me.menuItem_BTSPP.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.menuItem_Serial, Me.menuItem_BLUESPP, Me.menuItem_CF, Me.menuItem_USB})
-        Me.menuItem_BTSPP.Text = "Peripheral settings"
+        Me.menuItem_PortType.Index = 0
+        Me.menuItem_PortType.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.menuItem_Serial, Me.menuItem_BLUESPP, Me.menuItem_CF, Me.menuItem_USB})
+        Me.menuItem_PortType.Text = "Peripheral settings"
         '
         'menuItem_Serial
         '

@@ -15,7 +15,7 @@ Partial Class Form_Main
     Private WithEvents menuItem_About As System.Windows.Forms.MenuItem
     Private WithEvents menuItem_Quit As System.Windows.Forms.MenuItem
     Private WithEvents menuItem2 As System.Windows.Forms.MenuItem
-    Private WithEvents menuItem_BTSPP As System.Windows.Forms.MenuItem
+    Private WithEvents menuItem_PortType As System.Windows.Forms.MenuItem
     Private WithEvents menuItem_Serial As System.Windows.Forms.MenuItem
     Private WithEvents menuItem_BLUESPP As System.Windows.Forms.MenuItem
     Private WithEvents menuItem_CF As System.Windows.Forms.MenuItem

@@ -667,7 +667,7 @@ Partial Public Class Form_Main
                 uidlist.RemoveAt(z)
                 uidlist.Add(Reader.UIDText)
 
-                Dim val As Integer = counters(z)
+                Dim count As Integer = counters(z)
                 ' Shift the counts after z down by one so they stay lined up with uidlist and
                 ' listBox_UID, where this tag has just moved from index z to the end. Then put its
                 ' count back in the last used slot, counterspointer - 1.
@@ -675,7 +675,7 @@ Partial Public Class Form_Main
                     counters(i) = counters(i + 1)
                 Next
                 counters(counters.Length - 2) = 0
-                counters(counterspointer - 1) = val
+                counters(counterspointer - 1) = count
 
                 Call MessageBeep(MessageBeepType.Ok)
 
@@ -694,21 +694,21 @@ Partial Public Class Form_Main
             ' to 104 elements, indices 0 to 103.
             If (counterspointer > counters.Length - 1) Then
                 ' ReDim without Preserve clears the array, so the counts and UIDs are copied out
-                ' to c and res first and written back afterwards.
-                Dim c(counters.Length - 1) As Integer
-                Dim res As New List(Of String)(counters.Length)
+                ' to oldcounters and olduidlist first and written back afterwards.
+                Dim oldcounters(counters.Length - 1) As Integer
+                Dim olduidlist As New List(Of String)(counters.Length)
                 Dim i As Integer
                 For i = 0 To counters.Length - 1
-                    c(i) = counters(i)
+                    oldcounters(i) = counters(i)
                     ' At this point uidlist holds exactly counters.Length entries, so every index
                     ' read here exists.
-                    res.Add(uidlist.Item(i))
+                    olduidlist.Add(uidlist.Item(i))
                 Next
-                ReDim counters(c.Length + 100)
-                uidlist = New List(Of String)(c.Length + 100)
-                For i = 0 To c.Length - 1
-                    counters(i) = c(i)
-                    uidlist.Add(res(i))
+                ReDim counters(oldcounters.Length + 100)
+                uidlist = New List(Of String)(oldcounters.Length + 100)
+                For i = 0 To oldcounters.Length - 1
+                    counters(i) = oldcounters(i)
+                    uidlist.Add(olduidlist(i))
                 Next
             End If
 

@@ -19,7 +19,7 @@ Partial Class Form_Main
     Private WithEvents Edit_RW As System.Windows.Forms.TextBox
     Private WithEvents panel_TopRW As System.Windows.Forms.Panel
     Private WithEvents label1 As System.Windows.Forms.Label
-    Private WithEvents button1 As System.Windows.Forms.Button
+    Private WithEvents button_CancelRW As System.Windows.Forms.Button
     Private WithEvents numeric_Block As System.Windows.Forms.NumericUpDown
     Private WithEvents panel_RW As System.Windows.Forms.Panel
     Private WithEvents label2 As System.Windows.Forms.Label
@@ -42,7 +42,7 @@ Partial Class Form_Main
     Private WithEvents tabPage_18000RW As System.Windows.Forms.TabPage
     Private WithEvents panel_Cmd As System.Windows.Forms.Panel
     Private WithEvents button_iso18000_write As System.Windows.Forms.Button
-    Private WithEvents button__iso18000_read As System.Windows.Forms.Button
+    Private WithEvents button_iso18000_read As System.Windows.Forms.Button
     Private WithEvents label_selectedEPC As System.Windows.Forms.Label
     Private WithEvents Button_iso18000_6_c_read_epc_gen2 As System.Windows.Forms.Button
     Private WithEvents panel_Data As System.Windows.Forms.Panel

@@ -97,7 +97,7 @@ Partial Public Class Form_Main
     End Sub
 
 
-    Private Sub button1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles button1.Click
+    Private Sub button_CancelRW_Click(ByVal sender As Object, ByVal e As EventArgs) Handles button_CancelRW.Click
 
         cancelread = True
         Edit_RW.Text = ""
@@ -340,12 +340,12 @@ Partial Public Class Form_Main
         Reader.Reader_Enable_PC_EPC(True)
 
         ' The upper bound is 10, so the buffer passed to the identify call holds 11 entries.
-        Dim _array As String() = New String(10) {}
-        ergeb = Reader.Reader_Iso18000_Identify(_array)
+        Dim uiis As String() = New String(10) {}
+        ergeb = Reader.Reader_Iso18000_Identify(uiis)
 
         If ergeb = 0 Then
             Dim UID_String As String
-            For Each UID_String In _array
+            For Each UID_String In uiis
                 ' uidlist holds the raw reader string, while the list box row carries the " (n) "
                 ' suffix, so matching is done against uidlist only.
                 Dim X As Integer = uidlist.IndexOf(UID_String)
@@ -358,7 +358,7 @@ Partial Public Class Form_Main
                     listBox_UIIs.Items.Add(newVal)
                     uidlist.RemoveAt(X)
                     uidlist.Add(UID_String)
-                    Dim COSave As Integer = counters(X)
+                    Dim count As Integer = counters(X)
 
                     ' This shifts the counts after X one slot left to follow the moved entry, then
                     ' puts the saved count back at counterspointer - 1.
@@ -366,9 +366,9 @@ Partial Public Class Form_Main
                         counters(i) = counters(i + 1)
                     Next
                     counters(counters.Length - 2) = 0
-                    counters(counterspointer - 1) = COSave
+                    counters(counterspointer - 1) = count
                     MessageBeep(MessageBeepType.Ok)
-                    ' The rest of _array is handled in the same round.
+                    ' The rest of uiis is handled in the same round.
                     Continue For
                 End If
                 listBox_UIIs.Items.Add(UID_String)
@@ -379,17 +379,17 @@ Partial Public Class Form_Main
                 ' for example, a length of 10 is copied into 10 slots and then into a new array of
                 ' 111.
                 If counterspointer > counters.Length - 1 Then
-                    Dim icounters As Integer() = New Integer(counters.Length - 1) {}
-                    Dim guidlist As New List(Of String)(counters.Length)
+                    Dim oldcounters As Integer() = New Integer(counters.Length - 1) {}
+                    Dim olduidlist As New List(Of String)(counters.Length)
                     For j As Integer = 0 To counters.Length - 1
-                        icounters(j) = counters(j)
-                        guidlist.Add(uidlist(j))
+                        oldcounters(j) = counters(j)
+                        olduidlist.Add(uidlist(j))
                     Next
-                    counters = New Integer(icounters.Length + 100) {}
-                    uidlist = New List(Of String)(icounters.Length + 100)
-                    For j As Integer = 0 To icounters.Length - 1
-                        counters(j) = icounters(j)
-                        uidlist.Add(guidlist(j))
+                    counters = New Integer(oldcounters.Length + 100) {}
+                    uidlist = New List(Of String)(oldcounters.Length + 100)
+                    For j As Integer = 0 To oldcounters.Length - 1
+                        counters(j) = oldcounters(j)
+                        uidlist.Add(olduidlist(j))
 
                     Next
                 End If
@@ -449,10 +449,10 @@ Partial Public Class Form_Main
         End If
 
 
-        Dim uid_weiteres As Byte() = Nothing
+        Dim epc As Byte() = Nothing
         If Convert.ToInt16(label_selectedEPC.Tag) <> -1 Then
             Try
-                uid_weiteres = microsensys.DevTools.Converter.HEXString.ToByteArray(label_selectedEPC.Text)
+                epc = microsensys.DevTools.Converter.HEXString.ToByteArray(label_selectedEPC.Text)
             Catch ex As Exception
                 label_selectedEPC.Text = "No EPC selected so far..."
                 label_selectedEPC.Tag = -1
@@ -461,19 +461,19 @@ Partial Public Class Form_Main
 
         End If
 
-        ergeb = Reader.ISO18000_WriteWords(uid_weiteres, hex_array_words, Convert.ToUInt16(numericUpDown_page.Value), Convert.ToUInt16(numericUpDown_address.Value), Convert.ToUInt16(numericUpDown_count.Value))
+        ergeb = Reader.ISO18000_WriteWords(epc, hex_array_words, Convert.ToUInt16(numericUpDown_page.Value), Convert.ToUInt16(numericUpDown_address.Value), Convert.ToUInt16(numericUpDown_count.Value))
         ISO18000_6c_ResultOutput(ergeb, "")
     End Sub
 
-    Private Sub button__iso18000_read_Click(ByVal sender As Object, ByVal e As EventArgs) Handles button__iso18000_read.Click
+    Private Sub button_iso18000_read_Click(ByVal sender As Object, ByVal e As EventArgs) Handles button_iso18000_read.Click
 
 
         ' The buffer has an upper bound of count + 1, so it holds count + 2 bytes.
         Dim hex_array_words As Byte() = New Byte(Convert.ToInt16(numericUpDown_count.Value + 1)) {}
-        Dim uid_weiteres As Byte() = Nothing
+        Dim epc As Byte() = Nothing
         If Convert.ToInt16(label_selectedEPC.Tag) <> -1 Then
             Try
-                uid_weiteres = microsensys.DevTools.Converter.HEXString.ToByteArray(label_selectedEPC.Text)
+                epc = microsensys.DevTools.Converter.HEXString.ToByteArray(label_selectedEPC.Text)
             Catch ex As Exception
                 label_selectedEPC.Text = "No EPC selected so far..."
                 label_selectedEPC.Tag = -1
@@ -481,7 +481,7 @@ Partial Public Class Form_Main
             End Try
         End If
 
-        ergeb = Reader.ISO18000_ReadWords(uid_weiteres, hex_array_words, Convert.ToUInt16(numericUpDown_page.Value), Convert.ToUInt16(numericUpDown_address.Value), Convert.ToUInt16(numericUpDown_count.Value))
+        ergeb = Reader.ISO18000_ReadWords(epc, hex_array_words, Convert.ToUInt16(numericUpDown_page.Value), Convert.ToUInt16(numericUpDown_address.Value), Convert.ToUInt16(numericUpDown_count.Value))
 
 
         Strg = String.Empty

@@ -35,7 +35,7 @@ Namespace SampleApp_iID_interface_prot.V4_VB2010
         Private WithEvents menuItem_About As MenuItem
         Private WithEvents menuItem_Quit As MenuItem
         Private WithEvents menuItem2 As MenuItem
-        Private WithEvents menuItem_BTSPP As MenuItem
+        Private WithEvents menuItem_PortType As MenuItem
         Private WithEvents menuItem_Serial As MenuItem
         Private WithEvents menuItem_BLUESPP As MenuItem
         Private WithEvents menuItem_CF As MenuItem

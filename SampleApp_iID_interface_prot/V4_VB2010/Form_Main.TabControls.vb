@@ -30,7 +30,7 @@ Partial Public Class Form_Main
     ''' Handles clauses refer to these field names exactly as written, so renaming a field means
     ''' renaming every Handles reference to it, or those handlers stop compiling.
     ''' </summary>
-    Private WithEvents button1 As Button
+    Private WithEvents button_CancelRW As Button
     Private WithEvents numeric_Block As NumericUpDown
     Private WithEvents panel_RW As Panel
     Private WithEvents label2 As Label
@@ -53,7 +53,7 @@ Partial Public Class Form_Main
     Private WithEvents tabPage_18000RW As TabPage
     Private WithEvents panel_Cmd As Panel
     Private WithEvents button_iso18000_write As Button
-    Private WithEvents button__iso18000_read As Button
+    Private WithEvents button_iso18000_read As Button
     Private WithEvents label_selectedEPC As Label
     Private WithEvents Button_iso18000_6_c_read_epc_gen2 As Button
     Private WithEvents panel_Data As Panel

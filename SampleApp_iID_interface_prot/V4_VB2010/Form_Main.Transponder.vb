@@ -38,12 +38,12 @@ Partial Public Class Form_Main
                 uidlist.Add(Reader.UIDText)
 
                 ' shift the counts after z down, then put this tag's count in the last used slot
-                Dim val As Integer = counters(z)
+                Dim count As Integer = counters(z)
                 For CntIdx = z To (counters.Length - 2)
                     counters(CntIdx) = counters(CntIdx + 1)
                 Next
                 counters(counters.Length - 2) = 0
-                counters(counterspointer - 1) = val
+                counters(counterspointer - 1) = count
 
                 MessageBeep(MessageBeepType.Ok)
                 Return
@@ -57,17 +57,17 @@ Partial Public Class Form_Main
             ' grow counters and uidlist once every slot of counters is taken
             If (counterspointer > counters.Length - 1) Then
                 ' ReDim without Preserve clears the array, so copy counts and UIDs out first
-                Dim c(counters.Length - 1) As Integer
-                Dim res As New List(Of String)(counters.Length)
+                Dim oldcounters(counters.Length - 1) As Integer
+                Dim olduidlist As New List(Of String)(counters.Length)
                 For CntIdx = 0 To (counters.Length - 1)
-                    c(CntIdx) = counters(CntIdx)
-                    res.Add(uidlist.Item(CntIdx))
+                    oldcounters(CntIdx) = counters(CntIdx)
+                    olduidlist.Add(uidlist.Item(CntIdx))
                 Next
-                ReDim counters(c.Length + 100)
-                uidlist = New List(Of String)(c.Length + 100)
-                For CntIdx = 0 To (c.Length - 1)
-                    counters(CntIdx) = c(CntIdx)
-                    uidlist.Add(res(CntIdx))
+                ReDim counters(oldcounters.Length + 100)
+                uidlist = New List(Of String)(oldcounters.Length + 100)
+                For CntIdx = 0 To (oldcounters.Length - 1)
+                    counters(CntIdx) = oldcounters(CntIdx)
+                    uidlist.Add(olduidlist(CntIdx))
                 Next
             End If
 
@@ -273,7 +273,7 @@ Partial Public Class Form_Main
         Timer_Write.Enabled = True
     End Sub
 
-    Private Sub button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles button1.Click
+    Private Sub button_CancelRW_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles button_CancelRW.Click
         ' cancel read/write
         cancelread = True
         Me.Edit_RW.Text = ""
@@ -477,15 +477,15 @@ Partial Public Class Form_Main
 
         ' Inventory
         Reader.Reader_Enable_PC_EPC(True)
-        Dim _array As String() = New String(10) {}
+        Dim uiis As String() = New String(10) {}
         If withRssi Then
-            ergeb = Reader.Reader_Iso18000_Identify_Rssi(_array)
+            ergeb = Reader.Reader_Iso18000_Identify_Rssi(uiis)
         Else
-            ergeb = Reader.Reader_Iso18000_Identify(_array)
+            ergeb = Reader.Reader_Iso18000_Identify(uiis)
         End If
 
         If ergeb = 0 Then
-            For Each UID_String As String In _array
+            For Each UID_String As String In uiis
                 ' the UII without the RSSI suffix
                 Dim UII As String = UID_String
                 If withRssi AndAlso UID_String.IndexOf(" //// ") <> -1 Then
@@ -503,12 +503,12 @@ Partial Public Class Form_Main
                     uidlist.Add(UII)
 
                     ' shift the counts after X down, then put this tag's count in the last used slot
-                    Dim COSave As Integer = counters(X)
+                    Dim count As Integer = counters(X)
                     For CntIdx = X To (counters.Length - 2)
                         counters(CntIdx) = counters(CntIdx + 1)
                     Next
                     counters(counters.Length - 2) = 0
-                    counters(counterspointer - 1) = COSave
+                    counters(counterspointer - 1) = count
                     MessageBeep(MessageBeepType.Ok)
                     ' the rest of the round is handled too
                     Continue For
@@ -521,17 +521,17 @@ Partial Public Class Form_Main
 
                 ' grow counters and uidlist once every slot of counters is taken
                 If counterspointer > counters.Length - 1 Then
-                    Dim icounters As Integer() = New Integer(counters.Length - 1) {}
-                    Dim guidlist As New List(Of String)(counters.Length)
+                    Dim oldcounters As Integer() = New Integer(counters.Length - 1) {}
+                    Dim olduidlist As New List(Of String)(counters.Length)
                     For j As Integer = 0 To counters.Length - 1
-                        icounters(j) = counters(j)
-                        guidlist.Add(uidlist(j))
+                        oldcounters(j) = counters(j)
+                        olduidlist.Add(uidlist(j))
                     Next
-                    counters = New Integer(icounters.Length + 100) {}
-                    uidlist = New List(Of String)(icounters.Length + 100)
-                    For j As Integer = 0 To icounters.Length - 1
-                        counters(j) = icounters(j)
-                        uidlist.Add(guidlist(j))
+                    counters = New Integer(oldcounters.Length + 100) {}
+                    uidlist = New List(Of String)(oldcounters.Length + 100)
+                    For j As Integer = 0 To oldcounters.Length - 1
+                        counters(j) = oldcounters(j)
+                        uidlist.Add(olduidlist(j))
                     Next
                 End If
                 OLD_UIDText += UID_String & "\n"
@@ -637,11 +637,11 @@ Partial Public Class Form_Main
         Call Me.ISO18000_Write(True)
     End Sub
 
-    Private Sub button__iso18000_read_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles button__iso18000_read.Click
+    Private Sub button_iso18000_read_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles button_iso18000_read.Click
         Call Me.ISO18000_Read(False)
     End Sub
 
-    Private Sub button__iso18000_read_secure_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles button__iso18000_read_secure.Click
+    Private Sub button_iso18000_read_secure_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles button_iso18000_read_secure.Click
         Call Me.ISO18000_Read(True)
     End Sub
 
@@ -662,13 +662,13 @@ Partial Public Class Form_Main
         Dim password As Byte() = Nothing
         If secure AndAlso Not HexToBytes(Me.TextBox_AccessPassword.Text, password) Then Exit Sub
 
-        Dim uid_weiteres As Byte() = Nothing
-        If Not SelectedEPC(uid_weiteres) Then Exit Sub
+        Dim epc As Byte() = Nothing
+        If Not SelectedEPC(epc) Then Exit Sub
 
         If secure Then
-            ergeb = Reader.ISO18000_WriteWords_Secure(uid_weiteres, hex_array_words, Convert.ToUInt16(Me.numericUpDown_page.Value), Convert.ToUInt16(Me.numericUpDown_address.Value), Convert.ToUInt16(Me.numericUpDown_count.Value), password)
+            ergeb = Reader.ISO18000_WriteWords_Secure(epc, hex_array_words, Convert.ToUInt16(Me.numericUpDown_page.Value), Convert.ToUInt16(Me.numericUpDown_address.Value), Convert.ToUInt16(Me.numericUpDown_count.Value), password)
         Else
-            ergeb = Reader.ISO18000_WriteWords(uid_weiteres, hex_array_words, Convert.ToUInt16(Me.numericUpDown_page.Value), Convert.ToUInt16(Me.numericUpDown_address.Value), Convert.ToUInt16(Me.numericUpDown_count.Value))
+            ergeb = Reader.ISO18000_WriteWords(epc, hex_array_words, Convert.ToUInt16(Me.numericUpDown_page.Value), Convert.ToUInt16(Me.numericUpDown_address.Value), Convert.ToUInt16(Me.numericUpDown_count.Value))
         End If
         ISO18000_6c_ResultOutput(ergeb, "")
     End Sub
@@ -683,13 +683,13 @@ Partial Public Class Form_Main
 
         ' count + 2 bytes
         Dim hex_array_words As Byte() = New Byte(Convert.ToInt16(Me.numericUpDown_count.Value + 1)) {}
-        Dim uid_weiteres As Byte() = Nothing
-        If Not SelectedEPC(uid_weiteres) Then Exit Sub
+        Dim epc As Byte() = Nothing
+        If Not SelectedEPC(epc) Then Exit Sub
 
         If secure Then
-            ergeb = Reader.ISO18000_ReadWords_Secure(uid_weiteres, hex_array_words, Convert.ToUInt16(Me.numericUpDown_page.Value), Convert.ToUInt16(Me.numericUpDown_address.Value), Convert.ToUInt16(Me.numericUpDown_count.Value), password)
+            ergeb = Reader.ISO18000_ReadWords_Secure(epc, hex_array_words, Convert.ToUInt16(Me.numericUpDown_page.Value), Convert.ToUInt16(Me.numericUpDown_address.Value), Convert.ToUInt16(Me.numericUpDown_count.Value), password)
         Else
-            ergeb = Reader.ISO18000_ReadWords(uid_weiteres, hex_array_words, Convert.ToUInt16(Me.numericUpDown_page.Value), Convert.ToUInt16(Me.numericUpDown_address.Value), Convert.ToUInt16(Me.numericUpDown_count.Value))
+            ergeb = Reader.ISO18000_ReadWords(epc, hex_array_words, Convert.ToUInt16(Me.numericUpDown_page.Value), Convert.ToUInt16(Me.numericUpDown_address.Value), Convert.ToUInt16(Me.numericUpDown_count.Value))
         End If
 
         Strg = String.Empty

@@ -11,7 +11,7 @@ Partial Public Class Form_Main
     ''' </summary>
     Private components As System.ComponentModel.IContainer
 
-	Friend WithEvents button__iso18000_read_secure As System.Windows.Forms.Button
+	Friend WithEvents button_iso18000_read_secure As System.Windows.Forms.Button
 	Friend WithEvents button_iso18000_write_secure As System.Windows.Forms.Button
 	Friend WithEvents TextBox_AccessPassword As System.Windows.Forms.TextBox
 	Friend WithEvents Label_password As System.Windows.Forms.Label

@@ -199,7 +199,7 @@ Public Class V4WindowTests
         Click(window, "button_Read")
         Tick(window, "Timer_Read", 2)
         Assert.Equal("CA-FE-00-00", Text("Edit_RW"))
-        Click(window, "button1")
+        Click(window, "button_CancelRW")
         Assert.Equal("", Text("Edit_RW"))
 
         Ctl(Of NumericUpDown)(window, "numeric_Bytes").Value = 129
@@ -262,18 +262,18 @@ Public Class V4WindowTests
         SetText("textBox_HexData", "11223344")
         Click(window, "button_iso18000_write")
         Assert.Equal("Result 0x0 reading/writing...", Text("textBox_ISO18000RW_Result"))
-        Click(window, "button__iso18000_read")
+        Click(window, "button_iso18000_read")
         Assert.Equal("Result 0x0, '1122334400' read...", Text("textBox_ISO18000RW_Result"))
 
         ' Bank 0, bytes 4-7: the access password, read with it.
         Ctl(Of NumericUpDown)(window, "numericUpDown_page").Value = 0
         Ctl(Of NumericUpDown)(window, "numericUpDown_address").Value = 4
         SetText("TextBox_AccessPassword", "12345678")
-        Click(window, "button__iso18000_read_secure")
+        Click(window, "button_iso18000_read_secure")
         Assert.Equal("Result 0x0, '1234567800' read...", Text("textBox_ISO18000RW_Result"))
 
         SetText("TextBox_AccessPassword", "00000000")
-        Click(window, "button__iso18000_read_secure")
+        Click(window, "button_iso18000_read_secure")
         Assert.Equal("Error 0x4 reading/writing...", Text("textBox_ISO18000RW_Result"))
 
         SetText("TextBox_AccessPassword", "12ZZ")

@@ -186,7 +186,7 @@ Public Class SampleCodeWindowTests
         Tick(window, "Timer_Read", 2)
         Assert.Equal("CA-FE-00-00", data.Text)
 
-        Click(window, "button1")
+        Click(window, "button_CancelRW")
         Assert.Equal("", data.Text)
     End Sub
 
@@ -261,7 +261,7 @@ Public Class SampleCodeWindowTests
         Dim result As TextBox = Ctl(Of TextBox)(window, "textBox_ISO18000RW_Result")
         Click(window, "button_iso18000_write")
         Assert.Equal("Result 0x0 reading/writing...", result.Text)
-        Click(window, "button__iso18000_read")
+        Click(window, "button_iso18000_read")
         Assert.Equal("Result 0x0, '1122334400' read...", result.Text)
 
         Click(window, "Button_iso18000_6_c_read_epc_gen2")
