@@ -2,7 +2,7 @@ Imports SampleApp_iID_interface_prot.V4_VS2010
 Imports SampleApp_iID_interface_prot.V4_VB2010
 
 ''' <summary>
-''' The V4 window's jobs, driven as a user drives them against the stand-in reader.
+''' What the V4 window does, driven as a user drives it against the stand-in reader.
 ''' </summary>
 Public Class V4WindowTests
     Implements IDisposable

@@ -2,7 +2,7 @@ Imports SampleApp_iID_interface_prot.V4_VS2010
 Imports SampleCode_VB2k10
 
 ''' <summary>
-''' The SampleCode window's jobs, driven as a user drives them against the stand-in reader.
+''' What the SampleCode window does, driven as a user drives it against the stand-in reader.
 ''' </summary>
 Public Class SampleCodeWindowTests
     Implements IDisposable
